@@ -1,6 +1,8 @@
 Imports System.Drawing.Color
 Imports System.Windows
 
+Namespace Global.Px.Globals.Consts.UI
+
 ''' <summary>
 ''' Holds the palette. The constructor fills in a dark theme, and the shared instance mc is what the
 ''' controls read.
@@ -160,3 +162,5 @@ Public Class MaxColorsTranslator
     Public FrameGotFocus As Pen
     Public FrameLostFocus As Pen
 End Class
+
+End Namespace

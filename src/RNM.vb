@@ -601,22 +601,22 @@ Public Class RNM
     End Sub
 
 #Region "Register Context Menu"
-    Private WithEvents mnuChangePaths As New System.Windows.Forms.MenuItem
+    Private WithEvents mnuChangePaths As New System.Windows.Forms.MenuItem("Change Paths")
     Private WithEvents mnuDRSettings As New System.Windows.Forms.MenuItem
-    Public cntxtMenu As New ContextMenu
+    Public cntxtMenu As New ContextMenu({mnuChangePaths, mnuDRSettings})
 
     Public Sub RegisterContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs, ByVal ix As Integer)
         If e.Button = Windows.Forms.MouseButtons.Right Then
             sender.ContextMenu = cntxtMenu
             ' Menu item 1 is labelled for VRay when the task path contains "vrayspawner". It is
-            ' disabled when nothing in lv is selected.
+            ' disabled when no node is selected in the list on screen.
             If sett.v.AllTasks(ix)(3).ToString.ToLower.IndexOf("vrayspawner") > -1 Then
                 sender.ContextMenu.MenuItems(1).text = "VRaySpawner Settings"
             Else
                 sender.ContextMenu.MenuItems(1).text = "Distributed Settings"
             End If
 
-            If lv.SelectedItems.Count = 0 Then
+            If RemoteFunctions.getSelectedNodes().Count = 0 Then
                 sender.ContextMenu.MenuItems(1).Enabled = False
             Else
                 sender.ContextMenu.MenuItems(1).Enabled = True

@@ -3,6 +3,7 @@ Imports System.Management
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports System.Net.Sockets
+Imports SolnoLin.sett
 
 Public Class RemoteFunctions
 

@@ -204,7 +204,7 @@ Public Class Win_Deactivate
         Dim licensesDir As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Bradetix\"
         ' The Bradetix folder under common application data must exist, since GetDirectories throws
         ' otherwise.
-        For Each dir In Directory.GetDirectories(licensesDir, "*")
+        For Each dir As String In Directory.GetDirectories(licensesDir, "*")
             ' Folder names are compared lowercased with spaces removed, so both spellings of the
             ' Bitmap Tracking folder map to btr.
             Dim i As Integer = foldersList.IndexOf(Path.GetFileName(dir).ToLower.Replace(" ", ""))

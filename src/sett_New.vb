@@ -73,9 +73,9 @@ Public Class Settings
 
     Public Sub LoadSettings() 'on start
 
-        If New NodeLicense().GetNodeCount(RNML, "") > 0 Then
+        If New A().B(RNML, "") > 0 Then
             RNM.SSet = True
-            RNM.IPs = New NodeLicense().GetNodeCount(RNML, "") 'global local nodes
+            RNM.IPs = New A().B(RNML, "") 'global local nodes
 
             If Not IO.Directory.Exists(RNMLocDat) Then IO.Directory.CreateDirectory(RNMLocDat)
 
