@@ -290,7 +290,7 @@ Public Class RemoteFunctions
                         Try
                             Dim chkdName As String
                             chkdName = IO.Path.GetFileNameWithoutExtension(v.AllTasks(RNM.TaskIx)(3).ToString)
-                            If v.AllTasks(RNM.TaskIx)(3) = "false" Then
+                            If v.AllTasks(RNM.TaskIx)(2) = "false" Then
                                 chkdName = IO.Path.GetFileNameWithoutExtension(v.AllTasks(RNM.TaskIx)(4).ToString)
                             End If
                             Dim str As String
@@ -536,7 +536,7 @@ Public Class RemoteFunctions
                             Dim tmpFile As String = tempPath & "\" & IO.Path.GetFileName(f) & ".tmp"
                             tryFileCopy(f, tmpFile, True)
 
-                            Dim rnmContent As String = EncDecFiles.Decrypt(tmpFile, "")
+                            Dim rnmContent As String = EncDecFiles.Decrypt(tmpFile, "ab!jg?df")
                             Dim linestext() As String = rnmContent.Split(vbCrLf)
 
                             If linestext.Count > 0 Then
