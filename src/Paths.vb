@@ -92,14 +92,16 @@ Public Class Paths
     Dim ver As Int32 = 0
 
     Try
-      ' On a failed conversion ver stays 0, so the range check below rejects it.
-      ver = txMaxVer.Text
+      ' On a failed conversion ver stays 0, so the range check below rejects it. Index 100 has
+      ' none to convert.
+      If CInt(Task(0)) < 100 Then ver = txMaxVer.Text
     Catch ex As Exception
       MsgBox(ex.ToString)
     End Try
 
-    ' Accepts 1 to 9, or 2010 to next year; for example, 10 and 2009 are rejected.
-    If ver < 1 Or (ver > 9 And ver < 2010) Or ver > DateTime.Now.Year + 1 Then
+    ' Accepts 1 to 9, or 2010 to next year; for example, 10 and 2009 are rejected. Index 100 (the
+    ' VNC viewer) has no max version.
+    If CInt(Task(0)) < 100 And (ver < 1 Or (ver > 9 And ver < 2010) Or ver > DateTime.Now.Year + 1) Then
 
       MsgBox("Wrong format in Max Version. Allowed formats: 1-9, 2008-" & (DateTime.Now.Year + 1).ToString)
 
@@ -112,8 +114,8 @@ Public Class Paths
       Task(4) = txStop.Text
       Task(5) = txMaxVer.Text
 
-      ' Index 100 is never stored in AllTasks.
-      If CInt(Task(0)) < 100 Then sett.v.AllTasks(Task(0)) = Task
+      ' Index 100 is never stored in AllTasks: it is the VNC viewer's path.
+      If CInt(Task(0)) < 100 Then sett.v.AllTasks(Task(0)) = Task Else sett.v.vncPath = Task(3)
       ChangeLabels()
 
       Dim saveSett As New Settings

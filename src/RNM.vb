@@ -269,7 +269,7 @@ Public Class RNM
     Private Sub dg_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles dg.MouseUp
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             ' A click on empty grid area clears both the selection and the current cell.
-            If Object.Equals(sender.HitTest(e.X, e.Y), DataGridView.HitTestInfo.Nowhere) Then
+            If sender.HitTest(e.X, e.Y).Type = DataGridViewHitTestType.None Then
                 sender.ClearSelection()
                 sender.CurrentCell = Nothing
             End If
@@ -471,16 +471,18 @@ Public Class RNM
                 If File.Exists(sett.v.vncPath) Then
 
                     Dim ProgStep As Integer
-                    If lv.SelectedItems.Count > 0 Then
+                    ' The nodes selected in the list on screen.
+                    Dim selected As List(Of String) = RemoteFunctions.getSelectedNodes()
+                    If selected.Count > 0 Then
                         ' The integer step truncates, so 3 nodes give a step of 33 and the bar
                         ' stops at 99 before it is reset.
-                        ProgStep = 100 / lv.SelectedItems.Count
+                        ProgStep = 100 / selected.Count
                     Else
                         ProgStep = 1
                     End If
                     ProgressBar1.Step = ProgStep
-                    For i As Integer = 0 To lv.SelectedItems.Count - 1
-                        Dim lvNode As String = lv.SelectedItems(i).SubItems(0).Text
+                    For i As Integer = 0 To selected.Count - 1
+                        Dim lvNode As String = selected(i)
 
                         ProgressBar1.PerformStep()
                         StatusBar.Text = lvNode
@@ -494,7 +496,7 @@ Public Class RNM
                 End If
 
             Case Windows.Forms.MouseButtons.Right
-                ' An index of 100 or more opens the path dialog with no task assigned.
+                ' Index 100 opens the path dialog on the VNC viewer's path.
                 ChangePath(100)
         End Select
 
@@ -572,9 +574,12 @@ Public Class RNM
 
     Private Sub ChangePath(ByVal i As Integer)
         Dim xPath As New Paths
-        ' Only indexes below 100 refer to an AllTasks entry.
+        ' Only indexes below 100 refer to an AllTasks entry. 100 is the VNC viewer, whose path sits
+        ' in slot 3 as in the old [Paths100] section.
         If i < 100 Then
             xPath.Task = sett.v.AllTasks(i)
+        Else
+            xPath.Task = {i.ToString, "VNC Viewer", "true", sett.v.vncPath, "", "", "true"}
         End If
         xPath.Location = New Point(Location.X + 1, Location.Y + 30)
         xPath.ShowDialog()

@@ -74,7 +74,7 @@ Public Class SetGet_DR_Settings
 
 				If nodes.IndexOf(inpn) > -1 Then lns(ind) = split(0) & " 1 " & split(2) _
 				Else If nodes.IndexOf(inpnB) > -1 Then lns(ind) = split(0) & " 1 " & split(2) _
-				Else : lns(ind) = split(0) & " 0 " & split(2)
+				Else lns(ind) = split(0) & " 0 " & split(2)
 
 				' Hosts already in the file are dropped, so only new ones are appended below.
 				keys.Remove(inpn) : keys.Remove(inpnB)

@@ -68,7 +68,8 @@ Public Class Win_Deactivate
         If Not BGW1.IsBusy = True Then
             BGW1.RunWorkerAsync()
         End If
-        Timer1.Enabled = False
+        ' Timer1 waits for BGW1's answer, then enables the online button or shows that it is offline.
+        Timer1.Enabled = True
     End Sub
 
     Private Sub BGW1_DoWork_1(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGW1.DoWork
@@ -555,6 +556,7 @@ Public Class Win_Deactivate
         End If
     End Sub
     Private Sub aDeactivate_Click(sender As Object, e As EventArgs) Handles bn_aDeactivate.Click
+        LicDeactivate("auto")
     End Sub
     Private Sub mDeactivate_Click(sender As Object, e As EventArgs) Handles bn_mDeactivate.Click
         ' Once codes exist, the button copies them instead of deactivating again.

@@ -12,4 +12,16 @@ Public Class StartTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Start_WithoutLicence_ShowsTheLicenceDialogOnceAndStaysADemo()
+        UI.OpenMain()
+        Threading.Thread.Sleep(1000)
+        Assert.Single(UI.StartDialogs, Function(d) d.StartsWith("RNM - Licence"))
+        Assert.Contains(UI.StartDialogs, Function(d) d.Contains("RNM will work only as demo"))
+        UI.Run(Sub()
+                   Assert.False(UI.Main.SSet)
+                   Assert.Equal(3, UI.Main.IPs)
+               End Sub)
+    End Sub
+
 End Class

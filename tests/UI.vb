@@ -9,6 +9,8 @@ Public Module UI
     Private invoker As Control
     Private ReadOnly handled As New HashSet(Of Form)
     Public ReadOnly Dialogs As New List(Of String)
+    ''' <summary>The dialogs that RNM's start opened.</summary>
+    Public StartDialogs As List(Of String)
     Public Answer As DialogResult = DialogResult.OK
     Public OnForm As Action(Of Form) = Sub(f) f.Close()
 
@@ -35,9 +37,12 @@ Public Module UI
     ''' <summary>Opens RNM once, as the program does, and answers its start-up dialogs.</summary>
     Public Sub OpenMain()
         Run(Sub()
-                If Not Main.Visible Then Main.Show()
+                If Main.Visible Then Exit Sub
+                Main.Show()
+                StartDialogs = Nothing
             End Sub)
         Thread.Sleep(1500)
+        If StartDialogs Is Nothing Then StartDialogs = Dialogs.ToList
     End Sub
 
     Private Sub Start()
@@ -58,15 +63,81 @@ Public Module UI
     End Sub
 
     Private Sub CloseDialogs(sender As Object, e As EventArgs)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not f.Modal OrElse handled.Contains(f) OrElse Not f.Visible Then Continue For
+        ' Message boxes go first: a dialog under one waits until it is answered. The other
+        ' dialogs' actions run after this tick, so that a message box they open is answered too.
+        Dim open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f)).ToList
+        Dim boxes = open.Where(Function(f) f.GetType.Name = "MessageBoxForm").ToList
+        For Each f In If(boxes.Count > 0, boxes, open)
             handled.Add(f)
             Dialogs.Add(f.Text & ": " & String.Join(" ", Texts(f)))
-            If f.GetType.Name = "MessageBoxForm" Then f.DialogResult = Answer Else OnForm(f)
+            Dim onThis = OnForm
+            If boxes.Count > 0 Then f.DialogResult = Answer Else f.BeginInvoke(Sub() onThis(f))
         Next
     End Sub
 
+    ' A control's text and its children's; a message box's message is a field of it.
     Public Function Texts(c As Control) As IEnumerable(Of String)
-        Return {c.Text}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Texts(x)))
+        Dim message = c.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim own As String = If(message Is Nothing, c.Text, CStr(message.GetValue(c)))
+        Return {own}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Texts(x)))
     End Function
+End Module
+
+''' <summary>Helpers shared by the tests: the stand-ins' log, waiting, node selection.</summary>
+Public Module Helpers
+
+    Public ReadOnly Property StubLog As String
+        Get
+            Return Path.Combine(Environment.GetEnvironmentVariable("RNM_STUB_LOG"), "stubs.log")
+        End Get
+    End Property
+
+    ''' <summary>The stand-ins' log lines written while action ran.</summary>
+    Public Function Logged(action As Action) As List(Of String)
+        Dim before As Integer = If(File.Exists(StubLog), File.ReadAllLines(StubLog).Length, 0)
+        action()
+        Threading.Thread.Sleep(700) ' Shell starts the stand-ins without waiting for them.
+        Return If(File.Exists(StubLog), File.ReadAllLines(StubLog).Skip(before).ToList, New List(Of String))
+    End Function
+
+    Public Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim until As Date = Date.UtcNow.AddSeconds(seconds)
+        Do
+            Dim ok As Boolean
+            UI.Run(Sub() ok = condition())
+            If ok Then Return True
+            Threading.Thread.Sleep(250)
+        Loop While Date.UtcNow < until
+        Return False
+    End Function
+
+    ''' <summary>Sets the node list and rebuilds the grid, with the given rows selected.</summary>
+    Public Sub UseNodes(nodes As String(), ParamArray selected As Integer())
+        sett.v.Nodes.Clear()
+        sett.v.Nodes.AddRange(nodes)
+        LV_Func.ChangeLabels()
+        UI.Main.dg.ClearSelection()
+        For Each i In selected
+            UI.Main.dg.Rows(i).Selected = True
+        Next
+    End Sub
+
+    Public Function NewFolder() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "rnm-test-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+
+    ''' <summary>Runs action with message boxes answered by answer, other dialogs by onForm.</summary>
+    Public Sub Answering(answer As DialogResult, onForm As Action(Of Form), action As Action)
+        UI.Answer = answer
+        If onForm IsNot Nothing Then UI.OnForm = onForm
+        Try
+            UI.Run(action)
+        Finally
+            UI.Answer = DialogResult.OK
+            UI.OnForm = Sub(f) f.Close()
+        End Try
+    End Sub
+
 End Module

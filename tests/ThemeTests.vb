@@ -1,0 +1,59 @@
+Public Class ThemeTests
+
+    <Fact>
+    Public Sub ThemedControls_TakeTheSharedPalette_AndPaintWithoutHangingTheWindow()
+        UI.OpenMain()
+        Dim ticks As Integer = 0
+        Dim form As New Form
+        UI.Run(Sub()
+                   Dim mc = MaxColorsTranslator.mc
+                   Dim box As New Max_TextBox With {.HintText = "hint", .BorderStyle = BorderStyle.FixedSingle}
+                   Dim label As New Max_Label, radio As New Max_RadioButton, panel As New Max_Panel
+                   form.Controls.AddRange({box, New Max_ComboBox, New Max_NumericUpDown With {.Top = 30}, New Max_ProgressBar With {.Top = 60, .Value = 40},
+                                           New px_ListView With {.Top = 90, .View = View.Details}, New Max_CheckBox With {.Top = 200}, New Max_Button With {.Top = 230}, label, radio, panel})
+                   label.ColorProvider = mc : radio.ColorProvider = mc : panel.ColorProvider = mc
+                   dn_Style.SetUIStyle(form)
+                   form.Show()
+                   Assert.Equal(mc.background, panel.BackColor)
+                   Assert.Equal(mc.text, label.ForeColor)
+                   Assert.Equal(mc.edit_bc, box.BackColor)
+                   Assert.Equal(mc.background, form.Controls.OfType(Of Max_Button).Single.BackColor)
+                   Assert.Equal(mc.background, form.Controls.OfType(Of Max_CheckBox).Single.BackColor)
+                   AddHandler UI.Main.TimerIN.Tick, Sub() ticks += 1
+               End Sub)
+        Threading.Thread.Sleep(3500)
+        UI.Run(Sub() form.Close())
+        Assert.True(ticks >= 2, "the status timer stopped ticking")
+    End Sub
+
+    <Fact>
+    Public Sub ProgressCells_DrawTheirBarFromTheTag()
+        UI.OpenMain()
+        UI.Run(Sub()
+                   Dim dg = UI.Main.dg
+                   UseNodes({"n1"})
+                   dg.ClearSelection()
+                   Dim cell = dg.Rows(0).Cells("Column3")
+                   cell.Tag = 50
+                   Dim bounds = dg.GetCellDisplayRectangle(cell.ColumnIndex, 0, False)
+                   Using bmp As New Bitmap(dg.Width, dg.Height)
+                       dg.DrawToBitmap(bmp, New Rectangle(0, 0, dg.Width, dg.Height))
+                       Assert.Equal(Color.FromArgb(0, 120, 150).ToArgb, bmp.GetPixel(bounds.X + 3, bounds.Y + bounds.Height \ 2).ToArgb)
+                       Assert.NotEqual(Color.FromArgb(0, 120, 150).ToArgb, bmp.GetPixel(bounds.Right - 3, bounds.Y + bounds.Height \ 2).ToArgb)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CheckImageList_DrawsAnEmptyAndACheckedBoxFromTheBackground()
+        Dim images = Icons.CheckImageList(Color.FromArgb(200, 200, 200))
+        Assert.Equal(2, images.Images.Count)
+        Dim empty = CType(images.Images(0), Bitmap), checked = CType(images.Images(1), Bitmap)
+        ' The frame is a grey darker than the background; inside, the empty box stays clear.
+        Dim frame = empty.GetPixel(1, 7)
+        Assert.True(frame.A = 255 And frame.R = frame.G And frame.G = frame.B And frame.R < 200)
+        Assert.Equal(0, empty.GetPixel(5, 9).A)
+        Assert.Equal(Color.FromArgb(0, 120, 90).ToArgb, checked.GetPixel(5, 9).ToArgb)
+    End Sub
+
+End Class
