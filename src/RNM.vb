@@ -464,7 +464,9 @@ Public Class RNM
         RemoteFunctions.ShutDownNode()
     End Sub
 
-    Private Sub VNC_Viewer_Click(sender As Object, e As MouseEventArgs) Handles VNC_Viewer.Click, VNC_Viewer.MouseUp
+    ' MouseUp alone serves both buttons: a left click also raises Click, which would open each
+    ' viewer a second time.
+    Private Sub VNC_Viewer_Click(sender As Object, e As MouseEventArgs) Handles VNC_Viewer.MouseUp
 
         Select Case e.Button
             Case Windows.Forms.MouseButtons.Left

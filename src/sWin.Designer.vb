@@ -27,29 +27,29 @@ Partial Class sWin
         Me.rb_Method1 = New SolnoLin.Max_RadioButton()
         Me.rb_Method2 = New SolnoLin.Max_RadioButton()
         Me.lb_ExchPath = New SolnoLin.Max_Label()
-        Me.tx_ExchPath = New SolnoLin.Max_TextBox()
+        Me.tx_ExchPath = New System.Windows.Forms.TextBox()
         Me.bn_Browse = New SolnoLin.Max_Button()
         Me.lb_User = New SolnoLin.Max_Label()
-        Me.tx_User = New SolnoLin.Max_TextBox()
+        Me.tx_User = New System.Windows.Forms.TextBox()
         Me.lb_Pass = New SolnoLin.Max_Label()
-        Me.tx_Pass = New SolnoLin.Max_TextBox()
+        Me.tx_Pass = New System.Windows.Forms.TextBox()
         Me.ch_SavePass = New SolnoLin.Max_CheckBox()
         Me.lb_NetDelay = New SolnoLin.Max_Label()
-        Me.nm_NetDelay = New SolnoLin.Max_NumericUpDown()
+        Me.nm_NetDelay = New System.Windows.Forms.NumericUpDown()
         Me.lb_Nodes = New SolnoLin.Max_Label()
-        Me.tx_Nodes = New SolnoLin.Max_TextBox()
+        Me.tx_Nodes = New System.Windows.Forms.TextBox()
         Me.bn_Apply = New SolnoLin.Max_Button()
         Me.bn_SaveLocal = New SolnoLin.Max_Button()
         Me.bn_SaveNet = New SolnoLin.Max_Button()
         Me.bn_OpenLocal = New SolnoLin.Max_Button()
         Me.bn_OpenNet = New SolnoLin.Max_Button()
         Me.RNMS_OV_exchPath = New SolnoLin.Max_CheckBox()
-        Me.RNMS_exchPath = New SolnoLin.Max_TextBox()
+        Me.RNMS_exchPath = New System.Windows.Forms.TextBox()
         Me.RNMS_OV_Settings = New SolnoLin.Max_CheckBox()
         Me.lb_everyIN = New SolnoLin.Max_Label()
-        Me.RNMS_everyIN = New SolnoLin.Max_NumericUpDown()
+        Me.RNMS_everyIN = New System.Windows.Forms.NumericUpDown()
         Me.lb_everyOUT = New SolnoLin.Max_Label()
-        Me.RNMS_everyOUT = New SolnoLin.Max_NumericUpDown()
+        Me.RNMS_everyOUT = New System.Windows.Forms.NumericUpDown()
         Me.RNMS_AlwaysOnTop = New SolnoLin.Max_CheckBox()
         Me.RNMS_MinimizeOnStart = New SolnoLin.Max_CheckBox()
         Me.RNMS_HideWhenMinimized = New SolnoLin.Max_CheckBox()
@@ -362,29 +362,29 @@ Partial Class sWin
     Friend WithEvents rb_Method1 As SolnoLin.Max_RadioButton
     Friend WithEvents rb_Method2 As SolnoLin.Max_RadioButton
     Friend WithEvents lb_ExchPath As SolnoLin.Max_Label
-    Friend WithEvents tx_ExchPath As SolnoLin.Max_TextBox
+    Friend WithEvents tx_ExchPath As System.Windows.Forms.TextBox
     Friend WithEvents bn_Browse As SolnoLin.Max_Button
     Friend WithEvents lb_User As SolnoLin.Max_Label
-    Friend WithEvents tx_User As SolnoLin.Max_TextBox
+    Friend WithEvents tx_User As System.Windows.Forms.TextBox
     Friend WithEvents lb_Pass As SolnoLin.Max_Label
-    Friend WithEvents tx_Pass As SolnoLin.Max_TextBox
+    Friend WithEvents tx_Pass As System.Windows.Forms.TextBox
     Friend WithEvents ch_SavePass As SolnoLin.Max_CheckBox
     Friend WithEvents lb_NetDelay As SolnoLin.Max_Label
-    Friend WithEvents nm_NetDelay As SolnoLin.Max_NumericUpDown
+    Friend WithEvents nm_NetDelay As System.Windows.Forms.NumericUpDown
     Friend WithEvents lb_Nodes As SolnoLin.Max_Label
-    Friend WithEvents tx_Nodes As SolnoLin.Max_TextBox
+    Friend WithEvents tx_Nodes As System.Windows.Forms.TextBox
     Friend WithEvents bn_Apply As SolnoLin.Max_Button
     Friend WithEvents bn_SaveLocal As SolnoLin.Max_Button
     Friend WithEvents bn_SaveNet As SolnoLin.Max_Button
     Friend WithEvents bn_OpenLocal As SolnoLin.Max_Button
     Friend WithEvents bn_OpenNet As SolnoLin.Max_Button
     Friend WithEvents RNMS_OV_exchPath As SolnoLin.Max_CheckBox
-    Friend WithEvents RNMS_exchPath As SolnoLin.Max_TextBox
+    Friend WithEvents RNMS_exchPath As System.Windows.Forms.TextBox
     Friend WithEvents RNMS_OV_Settings As SolnoLin.Max_CheckBox
     Friend WithEvents lb_everyIN As SolnoLin.Max_Label
-    Friend WithEvents RNMS_everyIN As SolnoLin.Max_NumericUpDown
+    Friend WithEvents RNMS_everyIN As System.Windows.Forms.NumericUpDown
     Friend WithEvents lb_everyOUT As SolnoLin.Max_Label
-    Friend WithEvents RNMS_everyOUT As SolnoLin.Max_NumericUpDown
+    Friend WithEvents RNMS_everyOUT As System.Windows.Forms.NumericUpDown
     Friend WithEvents RNMS_AlwaysOnTop As SolnoLin.Max_CheckBox
     Friend WithEvents RNMS_MinimizeOnStart As SolnoLin.Max_CheckBox
     Friend WithEvents RNMS_HideWhenMinimized As SolnoLin.Max_CheckBox
