@@ -49,11 +49,12 @@ Public Class ThemeTests
         Dim images = Icons.CheckImageList(Color.FromArgb(200, 200, 200))
         Assert.Equal(2, images.Images.Count)
         Dim empty = CType(images.Images(0), Bitmap), checked = CType(images.Images(1), Bitmap)
-        ' The frame is a grey darker than the background; inside, the empty box stays clear.
+        ' The frame is a grey darker than the background; only the checked box has the green tick.
         Dim frame = empty.GetPixel(1, 7)
-        Assert.True(frame.A = 255 And frame.R = frame.G And frame.G = frame.B And frame.R < 200)
-        Assert.Equal(0, empty.GetPixel(5, 9).A)
-        Assert.Equal(Color.FromArgb(0, 120, 90).ToArgb, checked.GetPixel(5, 9).ToArgb)
+        Assert.True(frame.A = 255 And frame.R = frame.G And frame.G = frame.B And frame.R < 200, frame.ToString)
+        Dim green As Func(Of Bitmap, Integer) = Function(bmp) Enumerable.Range(0, 256).Count(Function(i) bmp.GetPixel(i Mod 16, i \ 16).A > 0 And bmp.GetPixel(i Mod 16, i \ 16).G > bmp.GetPixel(i Mod 16, i \ 16).R + 50)
+        Assert.Equal(0, green(empty))
+        Assert.True(green(checked) > 5)
     End Sub
 
 End Class

@@ -13,6 +13,8 @@ Public Module UI
     Public StartDialogs As List(Of String)
     Public Answer As DialogResult = DialogResult.OK
     Public OnForm As Action(Of Form) = Sub(f) f.Close()
+    ''' <summary>What OnForm threw; the dialog is closed and Answering throws it again.</summary>
+    Public FormError As Exception
 
     Public ReadOnly Property Main As RNM
         Get
@@ -65,13 +67,26 @@ Public Module UI
     Private Sub CloseDialogs(sender As Object, e As EventArgs)
         ' Message boxes go first: a dialog under one waits until it is answered. The other
         ' dialogs' actions run after this tick, so that a message box they open is answered too.
+        ' A dialog that is shown again (RNM keeps its settings window) is answered again.
+        handled.RemoveWhere(Function(f) Not f.Visible)
         Dim open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f)).ToList
         Dim boxes = open.Where(Function(f) f.GetType.Name = "MessageBoxForm").ToList
         For Each f In If(boxes.Count > 0, boxes, open)
             handled.Add(f)
             Dialogs.Add(f.Text & ": " & String.Join(" ", Texts(f)))
             Dim onThis = OnForm
-            If boxes.Count > 0 Then f.DialogResult = Answer Else f.BeginInvoke(Sub() onThis(f))
+            If boxes.Count > 0 Then
+                f.DialogResult = Answer
+            Else
+                f.BeginInvoke(Sub()
+                                  Try
+                                      onThis(f)
+                                  Catch ex As Exception
+                                      FormError = ex
+                                      f.Close()
+                                  End Try
+                              End Sub)
+            End If
         Next
     End Sub
 
@@ -133,7 +148,9 @@ Public Module Helpers
         UI.Answer = answer
         If onForm IsNot Nothing Then UI.OnForm = onForm
         Try
+            UI.FormError = Nothing
             UI.Run(action)
+            If UI.FormError IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(UI.FormError).Throw()
         Finally
             UI.Answer = DialogResult.OK
             UI.OnForm = Sub(f) f.Close()
