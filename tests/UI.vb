@@ -43,8 +43,16 @@ Public Module UI
                 Main.Show()
                 StartDialogs = Nothing
             End Sub)
+        If StartDialogs IsNot Nothing Then Exit Sub
+        ' Unlicensed, the start ends with the Licence dialog; its notice follows at once.
+        Dim until As Date = Date.UtcNow.AddSeconds(20)
+        Dim shown As Boolean = False
+        Do Until shown Or Date.UtcNow > until
+            Thread.Sleep(200)
+            Run(Sub() shown = Dialogs.Any(Function(d) d.StartsWith("RNM - Licence")))
+        Loop
         Thread.Sleep(1500)
-        If StartDialogs Is Nothing Then StartDialogs = Dialogs.ToList
+        Run(Sub() StartDialogs = Dialogs.ToList)
     End Sub
 
     Private Sub Start()
