@@ -92,6 +92,8 @@ Public Module UI
                                   Catch ex As Exception
                                       FormError = ex
                                       f.Close()
+                                  Finally
+                                      handled.Remove(f)
                                   End Try
                               End Sub)
             End If
