@@ -68,8 +68,6 @@ Public Class IniFile
             lines.Add("[" & section & "]")
             lines.Add(key & "=" & value)
         End If
-        Dim dir As String = IO.Path.GetDirectoryName(path)
-        If dir <> "" AndAlso Not IO.Directory.Exists(dir) Then IO.Directory.CreateDirectory(dir)
         IO.File.WriteAllLines(path, lines)
     End Sub
 

@@ -4,6 +4,12 @@
 ''' </summary>
 Public Class NodeStatusTests
 
+    ''' <summary>Starts the RNM Server stand-in on exch, checking and saving every second.</summary>
+    Private Function StartServer(exch As String) As Process
+        File.WriteAllLines(Path.Combine(exch, "RNMServer.ini"), {"[Settings]", "Check every=1", "Save every=1"})
+        Return Process.Start(New ProcessStartInfo("mono", """" & Environment.GetEnvironmentVariable("RNM_SERVER") & """ """ & exch & """") With {.UseShellExecute = False})
+    End Function
+
     Private Function Cell(row As Integer, column As String) As String
         Return CStr(UI.Main.dg.Rows(row).Cells(column).Value)
     End Function
@@ -12,8 +18,7 @@ Public Class NodeStatusTests
     Public Sub Status_ShowsTheServersNodeOnWithItsTasks_AndFallsBackWhenItStops()
         UI.OpenMain()
         Dim exch As String = NewFolder()
-        File.WriteAllLines(Path.Combine(exch, "RNMServer.ini"), {"[Settings]", "Check every=1", "Save every=1"})
-        Dim server = Process.Start(New ProcessStartInfo("mono", """" & Environment.GetEnvironmentVariable("RNM_SERVER") & """ """ & exch & """") With {.UseShellExecute = False})
+        Dim server = StartServer(exch)
         Try
             UI.Run(Sub()
                        sett.v.remMethod = 1 : sett.v.exchPath = exch
@@ -41,8 +46,7 @@ Public Class NodeStatusTests
         UI.OpenMain()
         Dim exch As String = NewFolder()
         Dim log As String = Path.Combine(Environment.GetEnvironmentVariable("RNM_STUB_LOG"), "rnmserver.log")
-        File.WriteAllLines(Path.Combine(exch, "RNMServer.ini"), {"[Settings]", "Check every=1", "Save every=1"})
-        Dim server = Process.Start(New ProcessStartInfo("mono", """" & Environment.GetEnvironmentVariable("RNM_SERVER") & """ """ & exch & """") With {.UseShellExecute = False})
+        Dim server = StartServer(exch)
         Try
             Answering(DialogResult.Yes, Nothing, Sub()
                                                      sett.v.remMethod = 2 : sett.v.exchPath = exch
