@@ -14,6 +14,7 @@ Public Class SettingsTests
                                        w.rb_Method2.Checked = True
                                        w.tx_ExchPath.Text = exch
                                        w.tx_Nodes.Lines = {"node1", "node2", "", "node3", "node4"}
+                                       StopPoll()
                                        w.bn_Apply.PerformClick()
                                        f.Close()
                                    End Sub, Sub() UI.Main.bn_Settings.PerformClick())

@@ -69,6 +69,7 @@ Public Class TaskTests
                                        paths = f
                                        f.Controls("txName").Text = "VRay Next"
                                        f.Controls("txMaxVer").Text = "2020"
+                                       StopPoll()
                                        CType(f.Controls("Save"), Button).PerformClick()
                                    End Sub,
                   Sub() UI.Main.cntxtMenu.MenuItems(0).PerformClick())

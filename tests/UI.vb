@@ -138,6 +138,7 @@ Public Module Helpers
 
     ''' <summary>Sets the node list and rebuilds the grid, with the given rows selected.</summary>
     Public Sub UseNodes(nodes As String(), ParamArray selected As Integer())
+        StopPoll()
         sett.v.Nodes.Clear()
         sett.v.Nodes.AddRange(nodes)
         LV_Func.ChangeLabels()
@@ -145,6 +146,18 @@ Public Module Helpers
         For Each i In selected
             UI.Main.dg.Rows(i).Selected = True
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Stops RNM's status poll and waits on the UI thread until a running one has ended, so that
+    ''' a rebuilt grid can't clear NodeTags under it. ChangeLabels turns the poll on again.
+    ''' </summary>
+    Public Sub StopPoll()
+        UI.Main.TimerIN.Stop()
+        Do While UI.Main.bgWorkerIn.IsBusy
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
     End Sub
 
     Public Function NewFolder() As String

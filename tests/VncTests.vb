@@ -8,10 +8,11 @@ Public Class VncTests
     <Fact>
     Public Sub Vnc_RightClickSetsTheViewerPath_LeftClickOpensOneViewerPerSelectedNode()
         UI.OpenMain()
-        Dim viewer As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "programs", "vncviewer.exe")
+        Dim viewer As String = Path.Combine(Path.GetDirectoryName(GetType(VncTests).Assembly.Location), "..", "..", "..", "..", "stubs", "programs", "vncviewer.exe")
         Answering(DialogResult.OK, Sub(f)
                                        Assert.Equal("", f.Controls("txMaxVer").Text)
                                        f.Controls("txStart").Text = viewer
+                                       StopPoll()
                                        CType(f.Controls("Save"), Button).PerformClick()
                                    End Sub, Sub() MouseUpOnVnc(MouseButtons.Right))
         Dim lines As List(Of String) = Nothing
