@@ -63,8 +63,8 @@ Partial Public Class LV_Func
                     e.SuppressKeyPress = True
                     sender.SelectedItems.Clear()
                 End If
-                ' Runs for every key that reaches a ListBox, not only the shortcuts.
-                sender.TopIndex = 0
+                ' After a shortcut the list shows its top again; other keys keep the position.
+                If e.Control AndAlso (e.KeyCode = Keys.A Or e.KeyCode = Keys.I Or e.KeyCode = Keys.D) Then sender.TopIndex = 0
         End Select
     End Sub
 
@@ -109,8 +109,10 @@ Partial Public Class LV_Func
                     End If
                 Next
             Case "dg"
+                ' The filler column after the task columns counts too, so it is found and
+                ' rebuilt when no task column is enabled.
                 For i As Integer = 0 To RNM.dg.Columns.Count - 1
-                    If RNM.dg.Columns(i).Name.ToLower.IndexOf("task") = 0 Then
+                    If RNM.dg.Columns(i).Name.ToLower.IndexOf("task") = 0 Or RNM.dg.Columns(i).Name = "filling end" Then
                         n = i
                         Exit For
                     End If

@@ -13,7 +13,8 @@ Public Class Paths
 
     Dim openFileDialog As OpenFileDialog = New OpenFileDialog()
     openFileDialog.Title = "Select " & processName
-    openFileDialog.InitialDirectory = Path.GetDirectoryName(processPath)
+    ' An empty path, as for a new task, has no folder to start in.
+    If processPath <> "" Then openFileDialog.InitialDirectory = Path.GetDirectoryName(processPath)
     openFileDialog.Filter = ".exe (*.exe)|*.exe"
     openFileDialog.FilterIndex = 1
     openFileDialog.RestoreDirectory = True

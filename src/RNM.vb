@@ -174,7 +174,7 @@ Public Class RNM
                 End If
                 b = Not b
                 lstItms.Add(row)
-                sett.v.NodeTags.Add(New nTag() With {.NameIP = node})
+                sett.v.NodeTags.Add(New nTag() With {.NameIP = node, .Tasks = create_Tasks_list()})
             Next
 
             lv.BeginUpdate()
@@ -605,6 +605,7 @@ Public Class RNM
         DRSx.Height = Me.Height
         DRSx.Location = New Point((Me.Location.X + Me.Width), Me.Location.Y)
         DRSx.ShowDialog()
+        DRSx.Dispose()
     End Sub
 
 #Region "Register Context Menu"

@@ -134,7 +134,7 @@ Public Class Settings
                         Else
                             Try
                                 If CInt(pp(1).Substring(pp(1).Count - 5)) > 2000 Then
-                                    maxVer = pp(1).Substring(pp(1).Count - 5)
+                                    maxVer = pp(1).Substring(pp(1).Count - 4)
                                 End If
                             Catch
                             End Try

@@ -22,8 +22,16 @@ Public Class NodeStatusTests
         Try
             UI.Run(Sub()
                        sett.v.remMethod = 1 : sett.v.exchPath = exch
+                       ' The list view, when it is the list type, shows the status too.
+                       RNM.ListType = "lv"
+                       UseNodes({"localhost"})
+                   End Sub)
+            Dim listViewOn As Boolean = WaitFor(Function() UI.Main.lv.Items(0).SubItems(1).Text = "On", 20)
+            UI.Run(Sub()
+                       RNM.ListType = "dg"
                        UseNodes({"localhost", RNM.strHostName, "node7"}, 0)
                    End Sub)
+            Assert.True(listViewOn)
             Assert.True(WaitFor(Function() Cell(0, "Column2") = "On" And Cell(1, "Column2") = "On", 20))
             UI.Run(Sub()
                        Assert.EndsWith(" %", Cell(0, "Column3"))

@@ -10,7 +10,13 @@ Public Class VncTests
         UI.OpenMain()
         Dim viewer As String = Path.Combine(Path.GetDirectoryName(GetType(VncTests).Assembly.Location), "..", "..", "..", "..", "stubs", "programs", "vncviewer.exe")
         Answering(DialogResult.OK, Sub(f)
+                                       ' The browse button's file dialog is closed unanswered.
+                                       If f.GetType.Name <> "Paths" Then f.Close() : Return
                                        Assert.Equal("", f.Controls("txMaxVer").Text)
+                                       ' Browsing from an empty path opens the file dialog.
+                                       f.Controls("txStart").Text = ""
+                                       CType(f.Controls("bnStart"), Button).PerformClick()
+                                       Assert.Contains(UI.Dialogs, Function(d) d.StartsWith("Select VNC Viewer"))
                                        f.Controls("txStart").Text = viewer
                                        StopPoll()
                                        CType(f.Controls("Save"), Button).PerformClick()
