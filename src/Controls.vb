@@ -104,11 +104,15 @@ Public Class Max_CheckBox : Inherits CheckBox
 		End If
 
 		' Dark top and left edges with highlighted bottom and right edges give a sunken box.
-		g.DrawLines(New Pen(MaxColorsTranslator.mc._dDarkShadow), New Point() {New Point(x1, y1 + mbw),
+		Using p As New Pen(MaxColorsTranslator.mc._dDarkShadow)
+			g.DrawLines(p, New Point() {New Point(x1, y1 + mbw),
 			New Point(x1, y1), New Point(x1 + mbw, y1)})
+		End Using
 
-		g.DrawLines(New Pen(MaxColorsTranslator.mc.hilight), New Point() {New Point(x1 + mbw, y1),
+		Using p As New Pen(MaxColorsTranslator.mc.hilight)
+			g.DrawLines(p, New Point() {New Point(x1 + mbw, y1),
 			New Point(x1 + mbw, y1 + mbw), New Point(x1, y1 + mbw)})
+		End Using
 
 		If Me.Checked Then
 

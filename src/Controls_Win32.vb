@@ -81,10 +81,11 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 
 					Win32.SetDCBrushColor(dc, c_bar)
 					Win32.SetDCPenColor(dc, If(has_NCborder, c_bar, c_frame))
-					' Bar width is Right * Value / (Maximum - Minimum). With Right 200, Value 30
-					' and range 0..100 it is 60. If Maximum equals Minimum the result is not
-					' finite, the conversion throws and the Catch ends the paint.
-					Win32.Rectangle(dc, rect.Left, rect.Top, rect.Right * (Value / (Maximum - Minimum)), rect.Bottom)
+					' Bar width is Right * (Value - Minimum) / (Maximum - Minimum). With Right 200,
+					' Value 30 and range 0..100 it is 60; range 50..150 at 100 gives 100. If Maximum
+					' equals Minimum the result is not finite, the conversion throws and the Catch
+					' ends the paint.
+					Win32.Rectangle(dc, rect.Left, rect.Top, rect.Right * ((Value - Minimum) / (Maximum - Minimum)), rect.Bottom)
 
 					rect.Offset(20, 0, 0, 0)
 

@@ -52,6 +52,8 @@ Partial Public Class Max_TextBox
                     Win32.RedrawWindow(Me.Handle, 0, 0, &H401) 'RDW_INVALIDATE Or RDW_FRAME
                 End If
             Case &H85 'WM_NCPAINT
+                ' The base draws the border and scroll bars of every style first.
+                MyBase.WndProc(m)
                 If Me.BorderStyle = Windows.Forms.BorderStyle.Fixed3D Then
                     SetColors_Win32()
                     Dim hDC As IntPtr
@@ -81,8 +83,6 @@ Partial Public Class Max_TextBox
                     ' Released outside the Try, so the DC is freed even when drawing throws.
                     Win32.ReleaseDC(Me.Handle, hDC)
                 End If
-                ' WM_NCPAINT for a Fixed3D box never reaches the base, so the system border is not
-                ' drawn.
                 m.Result = New IntPtr(0)
             Case &H14 'WM_ERASEBKGND
                 ' Reporting the erase as handled avoids flicker. WM_PAINT fills the background

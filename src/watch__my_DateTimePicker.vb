@@ -211,7 +211,9 @@ cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedB
                 ' raised to the 1px minimum.
                 Dim posX As Integer = CInt(Math.Ceiling(CDbl(progressVal) / 100 * cellBounds.Width - 1))
                 If posX = 0 Then posX = 1
-                g.FillRectangle(New SolidBrush(Color.FromArgb(0, 120, 150)), cellBounds.X + 1, cellBounds.Y + 1, posX, cellBounds.Height - 2)
+                Using bar As New SolidBrush(Color.FromArgb(0, 120, 150))
+                    g.FillRectangle(bar, cellBounds.X + 1, cellBounds.Y + 1, posX, cellBounds.Height - 2)
+                End Using
                 Dim rectBorder As New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width - 1, cellBounds.Height - 1)
 
             End If
@@ -232,6 +234,7 @@ cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedB
                 format.Alignment = StringAlignment.Far
             End If
             g.DrawString(CStr(text__1), cellStyle.Font, textBrush, cellBounds, format)
+            textBrush.Dispose() : format.Dispose()
         Catch
 
         End Try

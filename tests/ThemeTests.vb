@@ -1,5 +1,18 @@
 Public Class ThemeTests
 
+    ''' <summary>A themed text box that counts the non-client paints reaching the base.</summary>
+    Private Class NcPaintCount
+        Inherits Max_TextBox
+        Public Count As Integer
+        Public Sub NcPaint()
+            WndProc(Message.Create(Handle, &H85, New IntPtr(1), IntPtr.Zero))
+        End Sub
+        Protected Overrides Sub DefWndProc(ByRef m As Message)
+            If m.Msg = &H85 Then Count += 1
+            MyBase.DefWndProc(m)
+        End Sub
+    End Class
+
     <Fact>
     Public Sub ThemedControls_TakeTheSharedPalette_AndPaintWithoutHangingTheWindow()
         UI.OpenMain()
@@ -19,6 +32,13 @@ Public Class ThemeTests
                    Assert.Equal(mc.edit_bc, box.BackColor)
                    Assert.Equal(mc.background, form.Controls.OfType(Of Max_Button).Single.BackColor)
                    Assert.Equal(mc.background, form.Controls.OfType(Of Max_CheckBox).Single.BackColor)
+                   ' Every border style leaves its border and scroll bars to the base.
+                   For Each style In {BorderStyle.FixedSingle, BorderStyle.Fixed3D}
+                       Dim framed As New NcPaintCount With {.BorderStyle = style, .Top = 260}
+                       form.Controls.Add(framed)
+                       framed.NcPaint()
+                       Assert.Equal(1, framed.Count)
+                   Next
                    AddHandler UI.Main.TimerIN.Tick, Sub() ticks += 1
                End Sub)
         Threading.Thread.Sleep(3500)
@@ -55,6 +75,8 @@ Public Class ThemeTests
         Dim green As Func(Of Bitmap, Integer) = Function(bmp) Enumerable.Range(0, 256).Count(Function(i) bmp.GetPixel(i Mod 16, i \ 16).A > 0 And bmp.GetPixel(i Mod 16, i \ 16).G > bmp.GetPixel(i Mod 16, i \ 16).R + 50)
         Assert.Equal(0, green(empty))
         Assert.True(green(checked) > 5)
+        ' A dark background with a channel under 30 darkens that channel to 0.
+        Assert.Equal(2, Icons.CheckImageList(Color.Navy).Images.Count)
     End Sub
 
 End Class
