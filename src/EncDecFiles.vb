@@ -18,8 +18,8 @@ Module EncDecFiles
 
     Public Function GenerateKey() As String
         Dim objDESprovider As DESCryptoServiceProvider = CType(DES.Create(), DESCryptoServiceProvider)
-        ' Use the Automatically generated key for Encryption. 
-        Return ASCIIEncoding.ASCII.GetString(objDESprovider.Key)
+        ' Use the Automatically generated key for Encryption. Latin-1 keeps every byte of it.
+        Return Encoding.GetEncoding(28591).GetString(objDESprovider.Key)
     End Function
 
 #End Region
@@ -33,9 +33,9 @@ Module EncDecFiles
         Dim DES As New System.Security.Cryptography.DESCryptoServiceProvider()
         'A 64 bit key and IV is required for this provider.
         'Set secret key For DES algorithm.
-        DES.Key = ASCIIEncoding.ASCII.GetBytes(sKey)
+        DES.Key = Encoding.GetEncoding(28591).GetBytes(sKey)
         'Set initialization vector.
-        DES.IV = ASCIIEncoding.ASCII.GetBytes(sKey)
+        DES.IV = Encoding.GetEncoding(28591).GetBytes(sKey)
 
         'Create a DES encryptor from this instance
         Dim desencrypt As ICryptoTransform = DES.CreateEncryptor()
@@ -45,6 +45,7 @@ Module EncDecFiles
         'Read plain file the from File System into a byte array.
         Dim bytearrayinput(fsInput.Length - 1) As Byte
         fsInput.Read(bytearrayinput, 0, bytearrayinput.Length)
+        fsInput.Close()
         'Write Encrypted Data to File
         cryptostream.Write(bytearrayinput, 0, bytearrayinput.Length)
         'Close Crypto Stream and Automatically apply the FinalBlock.
@@ -60,9 +61,9 @@ Module EncDecFiles
         Dim DES As New System.Security.Cryptography.DESCryptoServiceProvider()
         'A 64 bit key and IV is required for this provider.
         'Set secret key for DES algorithm.
-        DES.Key = ASCIIEncoding.ASCII.GetBytes(sKey)
+        DES.Key = Encoding.GetEncoding(28591).GetBytes(sKey)
         'Set initialization vector.
-        DES.IV = ASCIIEncoding.ASCII.GetBytes(sKey)
+        DES.IV = Encoding.GetEncoding(28591).GetBytes(sKey)
 
         'Create a DES encryptor from this instance
         Dim desencrypt As ICryptoTransform = DES.CreateEncryptor()
@@ -88,12 +89,12 @@ Module EncDecFiles
             Dim DES As New System.Security.Cryptography.DESCryptoServiceProvider()
             'A 64 bit key and IV is required for this provider.
             'Set secret key For DES algorithm.                                  
-            DES.Key = ASCIIEncoding.ASCII.GetBytes(sKey)
+            DES.Key = Encoding.GetEncoding(28591).GetBytes(sKey)
             'Set initialization vector.
-            DES.IV = ASCIIEncoding.ASCII.GetBytes(sKey)
+            DES.IV = Encoding.GetEncoding(28591).GetBytes(sKey)
 
             ''Create a file stream to read the encrypted file back.
-            Dim fsRead As New System.IO.FileStream(sInputFilename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Using fsRead As New System.IO.FileStream(sInputFilename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             'Create a DES decryptor from this instance
             Dim desdencrypt As ICryptoTransform = DES.CreateDecryptor()
             'Create crypto stream set to read and do a 
@@ -103,7 +104,7 @@ Module EncDecFiles
             Dim fsDecrypted As New System.IO.StreamReader(cryptostream)
             strSource = fsDecrypted.ReadToEnd
             fsDecrypted.Close()
-            fsRead.Close()
+            End Using
         Catch
         End Try
         Return strSource

@@ -3,7 +3,8 @@ Public Class PasteCodeToMax
     Public Declare Function FindWindowA Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     Public Declare Function FindWindowExA Lib "user32" (ByVal hWnd As IntPtr, ByVal hWndChildAfterA As IntPtr, ByVal lpszClass As String, ByVal lpszWindow As String) As IntPtr
     Public Declare Function SendMessageA Lib "user32" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As String) As IntPtr
-    Public Declare Function GetWindow Lib "user32" (ByVal hWnd As Long, ByVal wCmd As Long) As Long
+    Public Declare Function SendMessageA Lib "user32" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+    Public Declare Function GetWindow Lib "user32" (ByVal hWnd As IntPtr, ByVal wCmd As Integer) As IntPtr
 
 	Private Const GW_CHILD = 5
     Private Const GW_HWNDNEXT = 2
@@ -34,7 +35,7 @@ Public Class PasteCodeToMax
 		' Set the text with a trailing line break, send a carriage-return character (13), then
 		' leave only a line break in the box.
 		SendMessageA(mHWND, WM_SETTEXT, IntPtr.Zero, code & vbCrLf)
-        SendMessageA(mHWND, WM_CHAR, 13, 1835009)
+        SendMessageA(mHWND, WM_CHAR, New IntPtr(13), New IntPtr(1835009))
 		SendMessageA(mHWND, WM_SETTEXT, IntPtr.Zero, vbCrLf)
 		Return
 	End Sub

@@ -177,7 +177,12 @@ Public Class RemoteFunctions
 
                     Case 0
 
-                        Shell("TaskKill.exe /s " & elm & " /u " & v.user & " /p " & v.pass & " /T /F /IM " & f_name & "*", vbHide)
+                        ' Windows refuses credentials for the local node, as in StopRemoteProcess.
+                        If elm = "localhost" Or elm = My.Computer.Name Or elm = "." Then
+                            Shell("TaskKill.exe /T /F /IM " & f_name & "*", vbHide)
+                        Else
+                            Shell("TaskKill.exe /s " & elm & " /u " & v.user & " /p " & v.pass & " /T /F /IM " & f_name & "*", vbHide)
+                        End If
                         Threading.Thread.Sleep(150 * net_delay)
                         If elm = "localhost" Or elm = My.Computer.Name Or elm = "." Then
                             Shell("schtasks.exe /create /TN pm_RNM_01 /TR " & Chr(34) & "\" & Chr(34) & args & "\" & Chr(34) & Chr(34) & " /SC onstart /DELAY 0001:00", vbHide)
@@ -394,7 +399,8 @@ Public Class RemoteFunctions
 
                                     EncDecFiles.Encrypt(file, str, "ab!jg?df")
                                 End If
-                            Catch
+                            Catch ex As Exception
+                                MsgBox("Error in RestartNode - " & ex.ToString)
                             End Try
                     End Select
                 Next
@@ -436,7 +442,8 @@ Public Class RemoteFunctions
 
                                     EncDecFiles.Encrypt(file, str, "ab!jg?df")
                                 End If
-                            Catch
+                            Catch ex As Exception
+                                MsgBox("Error in ShutDownNode - " & ex.ToString)
                             End Try
 
                     End Select

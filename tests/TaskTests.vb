@@ -30,6 +30,12 @@ Public Class TaskTests
         Assert.Contains("schtasks.exe /run /s node7 /u admin /p pw /I /TN pm_RNM_01", lines)
         UI.Run(Sub() lines = Logged(Sub() TaskButtons(0)(1).PerformClick()))
         Assert.Equivalent({"TaskKill.exe /s node7 /u admin /p pw /T /F /IM vrayspawner2014*", "TaskKill.exe /s node8 /u admin /p pw /T /F /IM vrayspawner2014*"}, lines)
+        ' The local node takes no credentials.
+        UI.Run(Sub()
+                   UseNodes({"localhost", "node7", "node8"}, 0)
+                   lines = Logged(Sub() TaskButtons(0)(0).PerformClick())
+               End Sub)
+        Assert.Contains("TaskKill.exe /T /F /IM vrayspawner2014*", lines)
     End Sub
 
     <Fact>
