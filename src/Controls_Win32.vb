@@ -29,11 +29,10 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 				Dim dc = Win32.GetWindowDC(Handle)
 
 				Try
-					' Stock objects 18 and 19 are DC_BRUSH and DC_PEN. Selecting them lets
-					' SetDCBrushColor and SetDCPenColor recolour the DC without creating or
-					' deleting GDI objects.
-					Win32.SelectObject(dc, Win32.GetStockObject(18))
-					Win32.SelectObject(dc, Win32.GetStockObject(19))
+					' Selecting the stock DC_BRUSH and DC_PEN lets SetDCBrushColor and
+					' SetDCPenColor recolour the DC without creating or deleting GDI objects.
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
 					Win32.SetDCBrushColor(dc, c_bg)
 					Win32.SetDCPenColor(dc, c_frame)
 					Win32.Rectangle(dc, 0, 0, rcClient.Right, rcClient.Bottom)
@@ -67,8 +66,8 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 				Try
 					Win32.GetClientRect(Handle, rect)
 
-					Win32.SelectObject(dc, Win32.GetStockObject(18))
-					Win32.SelectObject(dc, Win32.GetStockObject(19))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
 
 					Win32.SetDCBrushColor(dc, c_bg)
 					' With a non-client border already drawn, the inner outline takes the
@@ -76,8 +75,8 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 					Win32.SetDCPenColor(dc, If(has_NCborder, c_bg, c_frame))
 					Win32.Rectangle(dc, rect.Left, rect.Top, rect.Right, rect.Bottom)
 
-					Win32.SelectObject(dc, Win32.GetStockObject(18))
-					Win32.SelectObject(dc, Win32.GetStockObject(19))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
 
 					Win32.SetDCBrushColor(dc, c_bar)
 					Win32.SetDCPenColor(dc, If(has_NCborder, c_bar, c_frame))
@@ -89,8 +88,8 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 
 					rect.Offset(20, 0, 0, 0)
 
-					Win32.SelectObject(dc, Win32.GetStockObject(18))
-					Win32.SelectObject(dc, Win32.GetStockObject(19))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
 
 					Win32.SetTextColor(dc, c_fg)
 					Win32.SetBkMode(dc, 0)
@@ -105,7 +104,7 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 				m.Result = New IntPtr(0)
 				Exit Select
 
-			Case &H82 ' WM_NCDESTROY
+			Case Win32.WM.NCDESTROY
 				' WM_NCDESTROY is the last message the window gets, so the control's font is freed
 				' here before base processing.
 				If hFont <> IntPtr.Zero Then Win32.DeleteObject(hFont)
@@ -160,8 +159,8 @@ Partial Public Class Max_ComboBox : Inherits ComboBox
 			Try
 				Win32.GetClientRect(Handle, rect)
 
-				Win32.SelectObject(dc, Win32.GetStockObject(18))
-				Win32.SelectObject(dc, Win32.GetStockObject(19))
+				Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
+				Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
 				Win32.SetDCBrushColor(dc, c_bg)
 				Win32.SetDCPenColor(dc, c_frame)
 
@@ -205,8 +204,8 @@ Partial Public Class Max_ComboBox : Inherits ComboBox
 				Try
 					Win32.GetClientRect(Handle, rect)
 
-					Win32.SelectObject(dc, Win32.GetStockObject(18))
-					Win32.SelectObject(dc, Win32.GetStockObject(19))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
 
 					Win32.SetDCBrushColor(dc, c_bg)
 					Win32.SetDCPenColor(dc, c_frame)
@@ -249,7 +248,7 @@ Partial Public Class Max_ComboBox : Inherits ComboBox
 				m.Result = New IntPtr(0)
 				Exit Select
 
-			Case &H82 ' WM_NCDESTROY
+			Case Win32.WM.NCDESTROY
 				If hFont <> IntPtr.Zero Then Win32.DeleteObject(hFont)
 				MyBase.WndProc(m)
 				Exit Select
@@ -363,7 +362,7 @@ Partial Public Class Max_NumericUpDown : Inherits NumericUpDown
 			Dim dc = Win32.GetWindowDC(Handle)
 
 			Try
-				Win32.SelectObject(dc, Win32.GetStockObject(19))
+				Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
 				' A null brush draws the outline without filling over the client area.
 				Win32.SelectObject(dc, Win32.GetStockObject(Win32.NULL_BRUSH))
 				Win32.SetDCPenColor(dc, c_frame)
@@ -406,8 +405,8 @@ Partial Public Class Max_NumericUpDown : Inherits NumericUpDown
 				Try
 					Win32.GetClientRect(Handle, rect)
 
-					Win32.SelectObject(dc, Win32.GetStockObject(19))
-					Win32.SelectObject(dc, Win32.GetStockObject(18))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
+					Win32.SelectObject(dc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
 
 					Win32.SetDCBrushColor(dc, c_bg)
 					If is_NC_larger Then

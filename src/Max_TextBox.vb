@@ -44,14 +44,14 @@ Partial Public Class Max_TextBox
 
     Protected Overrides Sub WndProc(ByRef m As Windows.Forms.Message)
         Select Case m.Msg
-            Case &H7, &H8 'WM_SETFOCUS, WM_KILLFOCUS
+            Case Win32.WM_SETFOCUS, Win32.WM_KILLFOCUS
                 MyBase.WndProc(m)
                 ' Without visual styles the Fixed3D frame is redrawn on focus change, and
                 ' RDW_FRAME repaints the non-client area as well.
                 If Not Application.RenderWithVisualStyles And BorderStyle = Windows.Forms.BorderStyle.Fixed3D Then
                     Win32.RedrawWindow(Me.Handle, 0, 0, &H401) 'RDW_INVALIDATE Or RDW_FRAME
                 End If
-            Case &H85 'WM_NCPAINT
+            Case Win32.WM_NCPAINT
                 ' The base draws the border and scroll bars of every style first.
                 MyBase.WndProc(m)
                 If Me.BorderStyle = Windows.Forms.BorderStyle.Fixed3D Then
@@ -67,14 +67,14 @@ Partial Public Class Max_TextBox
                     hDC = Win32.GetWindowDC(Me.Handle)
                     Try
 
-                        Win32.SelectObject(hDC, Win32.GetStockObject(19)) 'DC_PEN
-                        Win32.SelectObject(hDC, Win32.GetStockObject(5)) 'Null Brush
+                        Win32.SelectObject(hDC, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
+                        Win32.SelectObject(hDC, Win32.GetStockObject(Win32.NULL_BRUSH))
                         Win32.SetDCPenColor(hDC, c_frame)
                         ' The outer line uses the frame color. SM_CXEDGE rings in the background
                         ' color then cover the system 3D edge.
                         Win32.Rectangle(hDC, 0, 0, screen.Right, screen.Bottom)
                         Win32.SetDCPenColor(hDC, c_bg)
-                        i = Win32.GetSystemMetrics(45) 'SM_CXEDGE
+                        i = Win32.GetSystemMetrics(Win32.SM_CXEDGE)
                         For d As Integer = 1 To i
                             Win32.Rectangle(hDC, d, d, screen.Right - d, screen.Bottom - d)
                         Next d
@@ -84,12 +84,12 @@ Partial Public Class Max_TextBox
                     Win32.ReleaseDC(Me.Handle, hDC)
                 End If
                 m.Result = New IntPtr(0)
-            Case &H14 'WM_ERASEBKGND
+            Case Win32.WM_ERASEBKGND
                 ' Reporting the erase as handled avoids flicker. WM_PAINT fills the background
                 ' itself.
                 m.Result = New IntPtr(1)
                 Return
-            Case &HF 'WM_PAINT
+            Case Win32.WM_PAINT
                 SetColors_Win32()
                 ' Enabled text, or no hint, lets the base paint and then adds a one-pixel frame
                 ' for FixedSingle. Otherwise this branch paints the whole client area, showing
@@ -102,8 +102,8 @@ Partial Public Class Max_TextBox
                         Dim hdc As IntPtr = Win32.GetDC(Me.Handle)
                         Try
                             Win32.GetClientRect(Me.Handle, rect)
-                            Win32.SelectObject(hdc, Win32.GetStockObject(19)) 'DC_PEN
-                            Win32.SelectObject(hdc, Win32.GetStockObject(5)) 'Null Brush
+                            Win32.SelectObject(hdc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
+                            Win32.SelectObject(hdc, Win32.GetStockObject(Win32.NULL_BRUSH))
                             Win32.SetDCPenColor(hdc, c_frame)
                             Win32.Rectangle(hdc, 0, 0, rect.Right, rect.Bottom)
                         Catch
@@ -114,8 +114,8 @@ Partial Public Class Max_TextBox
                     Dim hdc As IntPtr = Win32.BeginPaint(Me.Handle, ps)
                     Try
                         Win32.GetClientRect(Me.Handle, rect)
-                        Win32.SelectObject(hdc, Win32.GetStockObject(18)) 'DC_BRUSH
-                        Win32.SelectObject(hdc, Win32.GetStockObject(19)) 'DC_PEN
+                        Win32.SelectObject(hdc, Win32.GetStockObject(Win32.GDI_BRUSH.DC_BRUSH))
+                        Win32.SelectObject(hdc, Win32.GetStockObject(Win32.GDI_PEN.DC_PEN))
                         Win32.SetDCBrushColor(hdc, c_bg)
                         Win32.SetDCPenColor(hdc, If(Me.BorderStyle = Windows.Forms.BorderStyle.FixedSingle, c_frame, c_bg))
                         Win32.Rectangle(hdc, rect.Left, rect.Top, rect.Right, rect.Bottom)
@@ -127,7 +127,7 @@ Partial Public Class Max_TextBox
                             rt = rt.Offset(2, 2, -2, -2)
                         End If
                         Win32.SetTextColor(hdc, c_fg)
-                        Win32.SetBkMode(hdc, 1) 'Transparent
+                        Win32.SetBkMode(hdc, Win32.GDI_BACK.TRANSPARENT)
                         Win32.SelectObject(hdc, hFont)
                         Dim str As String
                         If Me.Text <> "" Or HintText = "" Then
@@ -143,7 +143,7 @@ Partial Public Class Max_TextBox
                     Win32.EndPaint(Me.Handle, ps)
                 End If
                 m.Result = New IntPtr(0)
-            Case &H82 'WM_NCDESTROY
+            Case Win32.WM.NCDESTROY
                 If hFont <> IntPtr.Zero Then Win32.DeleteObject(hFont)
                 MyBase.WndProc(m)
             Case Else
