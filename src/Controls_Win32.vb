@@ -51,13 +51,11 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 				' Returning without calling the base stops the default border from being drawn
 				' over this frame.
 				m.Result = New IntPtr(0)
-				Exit Select
 
 			Case Win32.WM_ERASEBKGND
 				' Reporting the background as erased avoids a fill before WM_PAINT, which covers
 				' the whole client area anyway.
 				m.Result = New IntPtr(1)
-				Exit Select
 
 			Case Win32.WM_PAINT
 				SetColors_Win32()
@@ -102,18 +100,15 @@ Partial Public Class Max_ProgressBar : Inherits ProgressBar
 				Win32.EndPaint(Handle, ps)
 
 				m.Result = New IntPtr(0)
-				Exit Select
 
 			Case Win32.WM.NCDESTROY
 				' WM_NCDESTROY is the last message the window gets, so the control's font is freed
 				' here before base processing.
 				If hFont <> IntPtr.Zero Then Win32.DeleteObject(hFont)
 				MyBase.WndProc(m)
-				Exit Select
 
 			Case Else
 				MyBase.WndProc(m)
-				Exit Select
 		End Select
 
 	End Sub
@@ -187,15 +182,12 @@ Partial Public Class Max_ComboBox : Inherits ComboBox
 					DrawFocusFrame()
 
 				End If
-				Exit Select
 
 			Case Win32.WM_NCPAINT
 				m.Result = New IntPtr(0)
-				Exit Select
 
 			Case Win32.WM_ERASEBKGND
 				m.Result = New IntPtr(1)
-				Exit Select
 
 			Case Win32.WM_PAINT
 				SetColors_Win32()
@@ -246,16 +238,13 @@ Partial Public Class Max_ComboBox : Inherits ComboBox
 				Win32.EndPaint(Handle, ps)
 
 				m.Result = New IntPtr(0)
-				Exit Select
 
 			Case Win32.WM.NCDESTROY
 				If hFont <> IntPtr.Zero Then Win32.DeleteObject(hFont)
 				MyBase.WndProc(m)
-				Exit Select
 
 			Case Else
 				MyBase.WndProc(m)
-				Exit Select
 		End Select
 
 	End Sub
@@ -383,11 +372,9 @@ Partial Public Class Max_NumericUpDown : Inherits NumericUpDown
 			Case Win32.WM_NCPAINT
 				NCPaint()
 				m.Result = New IntPtr(0)
-				Exit Select
 
 			Case Win32.WM_ERASEBKGND
 				m.Result = New IntPtr(1)
-				Exit Select
 
 			Case Win32.WM_PAINT
 				SetColors_Win32()
@@ -450,11 +437,9 @@ Partial Public Class Max_NumericUpDown : Inherits NumericUpDown
 				Win32.EndPaint(Me.Handle, ps)
 
 				m.Result = New IntPtr(0)
-				Exit Select
 
 			Case Else
 				MyBase.WndProc(m)
-				Exit Select
 		End Select
 
 	End Sub
