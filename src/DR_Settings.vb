@@ -13,7 +13,7 @@ Public Class DR_Settings
         Next
     End Sub
 
-    Private Sub ListView1_KeyPress(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles List_Nodes.KeyDown
+    Private Sub List_Nodes_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles List_Nodes.KeyDown
         LV_Func.Shortcuts(sender, e)
     End Sub
 

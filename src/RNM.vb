@@ -276,7 +276,7 @@ Public Class RNM
         End If
     End Sub
 
-    Private Sub dg_ColumnWithChanged(sender As Object, e As DataGridViewColumnEventArgs) Handles dg.ColumnWidthChanged
+    Private Sub dg_ColumnWidthChanged(sender As Object, e As DataGridViewColumnEventArgs) Handles dg.ColumnWidthChanged
     End Sub
 
     Private Sub dg_SortOrderChanged(sender As Object, e As EventArgs) Handles dg.Sorted

@@ -72,7 +72,7 @@ Public Class Win_Deactivate
         Timer1.Enabled = True
     End Sub
 
-    Private Sub BGW1_DoWork_1(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGW1.DoWork
+    Private Sub BGW1_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGW1.DoWork
         If IsConnectionAvailable() = True Then
             isOnline = 1
 
@@ -83,7 +83,7 @@ Public Class Win_Deactivate
         End If
     End Sub
 
-    Private Sub Timer1_Tick_1(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
+    Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
         If isOnline > -1 Then
             Timer1.Enabled = False
             If isOnline = 1 Then
@@ -283,7 +283,7 @@ Public Class Win_Deactivate
     ''' checks connectivity, 2 sends codes, 3 polls, 4 downloads, 5 and 7 advance. States 6 and 8
     ''' are handled by the timer. Any ActStatus text aborts to manual mode.
     ''' </summary>
-    Private Sub BGW1_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGW2.DoWork
+    Private Sub BGW2_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGW2.DoWork
         Dim WebClient = New System.Net.WebClient
         Dim dn As String
         Select Case ActState
@@ -356,7 +356,7 @@ Public Class Win_Deactivate
     ''' The UI-thread side of the BGW2 steps. While the state is unchanged, each tick appends a dot.
     ''' The worker clears LastStat on a state change so the next tick writes the new message.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer2.Tick
+    Private Sub Timer2_Tick(sender As System.Object, e As System.EventArgs) Handles Timer2.Tick
         Select Case ActState
             Case 1
                 If Not StatusBar.Text = LastStat Then
