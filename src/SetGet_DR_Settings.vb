@@ -28,8 +28,7 @@ Public Class SetGet_DR_Settings
 
 	Dim dir As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Autodesk\3dsMax\" & mVer & " - 64bit\ENU\en-US\plugcfg\"
 
-	Dim file_path As String = dir & "vray_dr.cfg"
-	Dim path As String = file_path
+	Dim path As String = dir & "vray_dr.cfg"
 
 	' If the folder is missing, only the message is shown and nothing is written.
 	If Not IO.Directory.Exists(dir) Then

@@ -34,8 +34,7 @@ Partial Public Class Settings
         Dim paths As Integer() = {0, 1, 2, 3, 4, 5}
         For Each i In paths
 
-            Dim pp() As String = {"", "", "", "", "", ""}
-            pp = sett.v.AllTasks((i))
+            Dim pp() As String = sett.v.AllTasks(i)
 
             RNMiniL.WriteString("Paths" & pp(0), "Name", pp(1))
             RNMiniL.WriteString("Paths" & pp(0), "StopAsStart", pp(2))

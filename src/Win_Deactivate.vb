@@ -138,7 +138,7 @@ Public Class Win_Deactivate
                     ' With a zero parent, each call returns the next top-level window of class
                     ' "3DSMAX" after the previous one. The loop ends at the last window or after
                     ' 101 calls.
-                    hwnd = (FindWindowExA(IntPtr.Zero, hWndOutput, "3DSMAX", vbNullString))
+                    hwnd = FindWindowExA(IntPtr.Zero, hWndOutput, "3DSMAX", vbNullString)
                     hWndOutput = hwnd
                     If (hwnd <> IntPtr.Zero) Then
                         PasteCodeToMax.pasteCode(hwnd, dCode)
@@ -266,7 +266,7 @@ Public Class Win_Deactivate
         'if there is not  an active internet connection then we get an error and the function returns false
         Try
             Dim objWebReq As System.Net.WebRequest
-            objWebReq = DirectCast(System.Net.WebRequest.Create("http://www.google.com/"), System.Net.HttpWebRequest)
+            objWebReq = System.Net.WebRequest.Create("http://www.google.com/")
             ' Only HTTP 200 counts as online. Error statuses throw and return False.
             Using objResp As System.Net.HttpWebResponse = objWebReq.GetResponse
                 Return objResp.StatusCode = Net.HttpStatusCode.OK

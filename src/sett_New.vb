@@ -100,7 +100,6 @@ Public Class Settings
                     sett.v.vncPath = RNMiniL.GetString("Paths100", "Start", "")
                     RNMiniL.WriteString("Settings", "vncPath", sett.v.vncPath)
                     RNMiniL.WriteInteger("Settings", "Version", New Main_Var().Version)
-                    RNMiniL.WriteInteger("Settings", "Version", New Main_Var().Version)
                     RNMiniL = New IniFile(RNMini)
                 End If
                 If verIni = 6400 Then
@@ -122,8 +121,6 @@ Public Class Settings
                         pp(3) = RNMiniL.GetString("Paths" & pp(0), "Start", "")
                         If pp(2) <> "true" Then
                             pp(4) = RNMiniL.GetString("Paths" & pp(0), "Stop", "")
-                        Else
-                            pp(4) = pp(4)
                         End If
                         Dim maxVer As String = ""
                         If pp(3).ToLower.IndexOf("\3ds max ") > -1 Then
@@ -144,7 +141,7 @@ pass:
 
                         pp(6) = RNMiniL.GetString("Paths" & pp(0), "Enabled", "true")
 
-                        sett.v.AllTasks((i)) = pp
+                        sett.v.AllTasks(i) = pp
 
                     End If
                 Next

@@ -209,12 +209,11 @@ cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedB
 
                 ' 50% of a 200px cell gives ceil(99)=99. 1% of 50px gives ceil(-0.5)=0, which is
                 ' raised to the 1px minimum.
-                Dim posX As Integer = CInt(Math.Ceiling(CDbl(progressVal) / 100 * cellBounds.Width - 1))
+                Dim posX As Integer = CInt(Math.Ceiling(progressVal / 100 * cellBounds.Width - 1))
                 If posX = 0 Then posX = 1
                 Using bar As New SolidBrush(Color.FromArgb(0, 120, 150))
                     g.FillRectangle(bar, cellBounds.X + 1, cellBounds.Y + 1, posX, cellBounds.Height - 2)
                 End Using
-                Dim rectBorder As New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width - 1, cellBounds.Height - 1)
 
             End If
 
