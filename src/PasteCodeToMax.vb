@@ -19,16 +19,16 @@ Public Class PasteCodeToMax
 
         Dim maxHWND As IntPtr = c1
         Dim zeroHWND As IntPtr = IntPtr.Zero
-        Dim maxRelayHWND, iconHWND2, scintHWND, mHWND As IntPtr
+        Dim maxRelayHWND, dialogHWND, scintHWND, mHWND As IntPtr
 
         maxRelayHWND = FindWindowExA(maxHWND, zeroHWND, "StatusPanel", vbNullString)
-        iconHWND2 = FindWindowExA(maxRelayHWND, zeroHWND, "#32770", vbNullString)
-        scintHWND = FindWindowExA(iconHWND2, zeroHWND, "MXS_Scintilla", vbNullString)
+        dialogHWND = FindWindowExA(maxRelayHWND, zeroHWND, "#32770", vbNullString)
+        scintHWND = FindWindowExA(dialogHWND, zeroHWND, "MXS_Scintilla", vbNullString)
 
         ' The MXS_Scintilla handle found above is replaced here. Text goes to the sibling after
         ' the dialog's first child.
-        If iconHWND2 Then
-            scintHWND = GetWindow(iconHWND2, GW_CHILD) 'The editbox of the MaxScript Listener.
+        If dialogHWND Then
+            scintHWND = GetWindow(dialogHWND, GW_CHILD) 'The editbox of the MaxScript Listener.
             mHWND = GetWindow(scintHWND, GW_HWNDNEXT)
         End If
 				

@@ -160,8 +160,8 @@ Public Class RemoteFunctions
             Dim list As List(Of String) = getSelectedNodes()
             Dim net_delay As Integer = v.netDelay
 
-            Dim tas_path As String = Task(1)
-            Dim args As String = Task(3)
+            Dim task_name As String = Task(1)
+            Dim start_path As String = Task(3)
             Dim f_name As String
 
             If Task(2).ToLower = "true" Then
@@ -185,9 +185,9 @@ Public Class RemoteFunctions
                         End If
                         Threading.Thread.Sleep(150 * net_delay)
                         If elm = "localhost" Or elm = My.Computer.Name Or elm = "." Then
-                            Shell("schtasks.exe /create /TN pm_RNM_01 /TR " & Chr(34) & "\" & Chr(34) & args & "\" & Chr(34) & Chr(34) & " /SC onstart /DELAY 0001:00", vbHide)
+                            Shell("schtasks.exe /create /TN pm_RNM_01 /TR " & Chr(34) & "\" & Chr(34) & start_path & "\" & Chr(34) & Chr(34) & " /SC onstart /DELAY 0001:00", vbHide)
                         Else
-                            Shell("schtasks.exe /create /s " & elm & " /u " & v.user & " /p " & v.pass & " /TN pm_RNM_01 /TR " & Chr(34) & "\" & Chr(34) & args & "\" & Chr(34) & Chr(34) & " /SC onstart /DELAY 0001:00", vbHide)
+                            Shell("schtasks.exe /create /s " & elm & " /u " & v.user & " /p " & v.pass & " /TN pm_RNM_01 /TR " & Chr(34) & "\" & Chr(34) & start_path & "\" & Chr(34) & Chr(34) & " /SC onstart /DELAY 0001:00", vbHide)
                         End If
                         Threading.Thread.Sleep(250 * net_delay)
                         If elm = "localhost" Or elm = My.Computer.Name Or elm = "." Then
@@ -205,8 +205,8 @@ Public Class RemoteFunctions
                     Case 1, 2
                         Try
                             Dim str As String
-                            str = RNM.strHostName & "|stop|" & tas_path & "|" & f_name & "|" & vbCrLf
-                            str += RNM.strHostName & "|start|" & tas_path & "|" & args & "|"
+                            str = RNM.strHostName & "|stop|" & task_name & "|" & f_name & "|" & vbCrLf
+                            str += RNM.strHostName & "|start|" & task_name & "|" & start_path & "|"
                             save_rnm(elm, str)
                         Catch ex As Exception
                             MsgBox("Error in StartRemoteProcess - " & ex.ToString)
@@ -225,21 +225,21 @@ Public Class RemoteFunctions
         If v.remMethod = 0 Or exchPathCheck() Then
             Dim list As List(Of String) = getSelectedNodes()
             Dim net_delay As Integer = v.netDelay
-            Dim tas_path As String = Task(1)
+            Dim task_name As String = Task(1)
             If Task(2).ToLower = "true" Then
                 f_name = Path.GetFileNameWithoutExtension(Task(3))
             Else
                 f_name = Path.GetFileNameWithoutExtension(Task(4))
             End If
 
-            Dim test As Integer
+            Dim ProgStep As Integer
             If list.Count > 0 Then
-                test = 100 / list.Count
+                ProgStep = 100 / list.Count
             Else
-                test = 1
+                ProgStep = 1
             End If
 
-            RNM.ProgressBar1.Step = test
+            RNM.ProgressBar1.Step = ProgStep
 
             For c = 0 To list.Count - 1
                 Dim elm As String = list(c)
@@ -258,7 +258,7 @@ Public Class RemoteFunctions
                             If Not System.IO.Directory.Exists(v.exchPath) Then
                                 MsgBox("Please set exchange path first - it has to be existing network path accessable for all machines")
                             Else
-                                Dim str As String = RNM.strHostName & "|stop|" & tas_path & "|" & f_name & "|"
+                                Dim str As String = RNM.strHostName & "|stop|" & task_name & "|" & f_name & "|"
                                 save_rnm(elm, str)
                             End If
                         Catch ex As Exception
@@ -314,15 +314,15 @@ Public Class RemoteFunctions
     End Sub
     Public Shared Sub Start_RemoteDesktop()
         Dim list As List(Of String) = getSelectedNodes()
-        Dim test As Integer
+        Dim ProgStep As Integer
 
         If list.Count > 0 Then
-            test = 100 / list.Count
+            ProgStep = 100 / list.Count
         Else
-            test = 1
+            ProgStep = 1
         End If
 
-        RNM.ProgressBar1.Step = test
+        RNM.ProgressBar1.Step = ProgStep
 
         For c = 0 To list.Count - 1
             Dim elm As String = list(c)
@@ -340,15 +340,15 @@ Public Class RemoteFunctions
 
         Dim list As List(Of String) = getSelectedNodes()
         Dim net_delay As Integer = v.netDelay
-        Dim test As Integer
+        Dim ProgStep As Integer
 
         If list.Count > 0 Then
-            test = 100 / list.Count
+            ProgStep = 100 / list.Count
         Else
-            test = 1
+            ProgStep = 1
         End If
 
-        RNM.ProgressBar1.Step = test
+        RNM.ProgressBar1.Step = ProgStep
 
         For c = 0 To list.Count - 1
             Dim elm As String = list(c)
@@ -369,16 +369,16 @@ Public Class RemoteFunctions
     Public Shared Sub RestartNode()
         If v.remMethod = 0 Or exchPathCheck() Then
             Dim list As List(Of String) = getSelectedNodes()
-            Dim test As Integer
+            Dim ProgStep As Integer
             If list.Count > 0 Then
-                test = 100 / list.Count
+                ProgStep = 100 / list.Count
             Else
-                test = 1
+                ProgStep = 1
             End If
 
-            RNM.ProgressBar1.Step = test
-            Dim z As DialogResult = MessageBox.Show("Are you sure you want to Restart Windows on selected nodes ?", "Restart PC", MessageBoxButtons.YesNo)
-            If z = DialogResult.Yes Then
+            RNM.ProgressBar1.Step = ProgStep
+            Dim answer As DialogResult = MessageBox.Show("Are you sure you want to Restart Windows on selected nodes ?", "Restart PC", MessageBoxButtons.YesNo)
+            If answer = DialogResult.Yes Then
                 For b = 0 To list.Count - 1
                     Dim elm As String = list(b)
                     Select Case v.remMethod
@@ -412,16 +412,16 @@ Public Class RemoteFunctions
     Public Shared Sub ShutDownNode()
         If v.remMethod = 0 Or exchPathCheck() Then
             Dim list As List(Of String) = getSelectedNodes()
-            Dim test As Integer
+            Dim ProgStep As Integer
             If list.Count > 0 Then
-                test = 100 / list.Count
+                ProgStep = 100 / list.Count
             Else
-                test = 1
+                ProgStep = 1
             End If
 
-            RNM.ProgressBar1.Step = test
-            Dim z As DialogResult = MessageBox.Show("Are you sure you want to Shutdown Windows on selected nodes ?", "Shutdown PC", MessageBoxButtons.YesNo)
-            If z = DialogResult.Yes Then
+            RNM.ProgressBar1.Step = ProgStep
+            Dim answer As DialogResult = MessageBox.Show("Are you sure you want to Shutdown Windows on selected nodes ?", "Shutdown PC", MessageBoxButtons.YesNo)
+            If answer = DialogResult.Yes Then
                 For b = 0 To list.Count - 1
                     Dim elm As String = list(b)
                     Select Case v.remMethod
@@ -679,14 +679,14 @@ Public Class RemoteFunctions
 
     Private Sub CreateTask_Click(sender As System.Object, e As System.EventArgs)
 
-        Dim test As Integer
+        Dim ProgStep As Integer
         If RNM.lv.SelectedItems.Count > 0 Then
-            test = 100 / RNM.lv.SelectedItems.Count
+            ProgStep = 100 / RNM.lv.SelectedItems.Count
         Else
-            test = 1
+            ProgStep = 1
         End If
 
-        RNM.ProgressBar1.Step = test
+        RNM.ProgressBar1.Step = ProgStep
         For c = 0 To RNM.lv.SelectedItems.Count - 1
             Dim elm As String = RNM.lv.SelectedItems(c).SubItems(0).Text
             RNM.ProgressBar1.PerformStep()
@@ -702,14 +702,14 @@ Public Class RemoteFunctions
 
     End Sub
     Private Sub OpenZ_Click(sender As System.Object, e As System.EventArgs)
-        Dim test As Integer
+        Dim ProgStep As Integer
         If RNM.lv.SelectedItems.Count > 0 Then
-            test = 100 / RNM.lv.SelectedItems.Count
+            ProgStep = 100 / RNM.lv.SelectedItems.Count
         Else
-            test = 1
+            ProgStep = 1
         End If
 
-        RNM.ProgressBar1.Step = test
+        RNM.ProgressBar1.Step = ProgStep
         For c = 0 To RNM.lv.SelectedItems.Count - 1
             Dim elm As String = RNM.lv.SelectedItems(c).SubItems(0).Text
             RNM.ProgressBar1.PerformStep()

@@ -218,7 +218,7 @@ cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedB
             End If
 
             ' in case you would want other text inside the cell like percentage value
-            Dim text__1 As Object = If(TypeOf value Is String, value, "")
+            Dim cellText As Object = If(TypeOf value Is String, value, "")
 
             ' text should have the same font, color and alignment like the default cell style
             Dim textBrush As New SolidBrush(If((Not Me.DataGridView.Rows(rowIndex).Selected), cellStyle.ForeColor, cellStyle.SelectionForeColor))
@@ -232,7 +232,7 @@ cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedB
             ElseIf cellStyle.Alignment = DataGridViewContentAlignment.MiddleRight Then
                 format.Alignment = StringAlignment.Far
             End If
-            g.DrawString(CStr(text__1), cellStyle.Font, textBrush, cellBounds, format)
+            g.DrawString(CStr(cellText), cellStyle.Font, textBrush, cellBounds, format)
             textBrush.Dispose() : format.Dispose()
         Catch
 
