@@ -1,4 +1,3 @@
-'Start of file content
 Imports System.Security.Cryptography
 Imports System.IO
 Imports System.Text
@@ -123,4 +122,3 @@ Module EncDecFiles
 
 
 End Module
-'End of file content
